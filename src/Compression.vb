@@ -1,0 +1,297 @@
+Imports System.IO
+Imports System.IO.Compression
+
+''' <summary>
+''' Shared zip and gzip helpers. The zip methods show errors in a message box and return False
+''' instead of throwing.
+''' </summary>
+Public Class Compression
+    ' Save/Open File Dialogs
+    Private Shared sfd As SaveFileDialog
+    Private Shared ofd As OpenFileDialog
+    ''' <summary>
+    ''' Compress a file/folder
+    ''' </summary>
+    ''' <param name="PathToCompress">File / Folder address to compress</param>
+    ''' <param name="TargetFilePath">Optional target file address. Default is current address + ".zip"</param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Shared Function Compress(ByVal PathToCompress As String, Optional ByVal TargetFilePath As String = "") As Boolean
+        Try
+            ' paths(1) has two slots. The second stays Nothing, and the Exists checks skip it.
+            Dim paths(1) As String
+            paths(0) = PathToCompress
+            Compress(paths, TargetFilePath)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Hata :")
+            Return False
+        End Try
+        Return True
+    End Function
+    ''' <summary>
+    ''' Compress Selected files and folders
+    ''' </summary>
+    ''' <param name="PathsToCompress">File / Folder addresses to compress</param>
+    ''' <param name="TargetFilePath">Optional target file address. Default is current folder + ".zip"</param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Shared Function Compress(ByVal PathsToCompress() As String, Optional ByVal TargetFilePath As String = "") As Boolean
+        ' Items are staged in a folder under the Templates special folder, zipped, and then the
+        ' staging folder is deleted.
+        Try
+            Dim SelectedFolder As String = ""
+
+            ' For Folders: Firstly Copy folders to an empty folder to omit problems of name duplication
+            If PathsToCompress.Length > 0 Then
+                For i As Integer = 0 To PathsToCompress.Length - 1
+                    If Directory.Exists(PathsToCompress(i)) Then ' Folder -> Copy folder to Templates Address
+                        Dim d As DirectoryInfo = New DirectoryInfo(PathsToCompress(i))
+                        ' The default target is the first folder path plus ".zip", e.g.
+                        ' C:\data\logs gives C:\data\logs.zip.
+                        If TargetFilePath = "" Then TargetFilePath = PathsToCompress(i) & ".zip"
+                        ' Only the first entry names and creates the staging folder. An existing
+                        ' folder with that name is deleted first.
+                        If i = 0 Then
+                            SelectedFolder = Environment.GetFolderPath(Environment.SpecialFolder.Templates) & "\" & d.Name
+                            If Directory.Exists(SelectedFolder) Then Directory.Delete(SelectedFolder, True)
+                            Directory.CreateDirectory(SelectedFolder)
+
+                        End If
+                        ' Each folder goes into a subfolder named after itself, so the zip keeps
+                        ' the folder name as its top level.
+                        FolderCopy(PathsToCompress(i), SelectedFolder & "\" & d.Name)
+                    End If
+                Next
+                For i As Integer = 0 To PathsToCompress.Length - 1 ' For Files
+                    If File.Exists(PathsToCompress(i)) Then
+                        Dim f As FileInfo = New FileInfo(PathsToCompress(i))
+                        ' Example: C:\in\report.txt gives C:\in\report.zip.
+                        If TargetFilePath = "" Then TargetFilePath = f.FullName.Replace(f.Extension, ".zip")
+                        If SelectedFolder = "" Then
+                            SelectedFolder = Environment.GetFolderPath(Environment.SpecialFolder.Templates) & "\" & f.Name.Replace(f.Extension, "")
+                            If Directory.Exists(SelectedFolder) Then Directory.Delete(SelectedFolder, True)
+                            Directory.CreateDirectory(SelectedFolder)
+                        End If
+                        ' File.Copy does not overwrite, so two files with the same name throw, and
+                        ' the method returns False.
+                        File.Copy(f.FullName, SelectedFolder & "\" & f.Name)
+                    End If
+                Next
+                ' If the user declines to overwrite, the old zip stays, but the staging folder is
+                ' still deleted and True is returned.
+                CompressDirectory(SelectedFolder, TargetFilePath)
+                Directory.Delete(SelectedFolder, True)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Hata :")
+            Return False
+        End Try
+        Return True
+    End Function
+    ''' <summary>
+    ''' Copies Folder into another folder even if the folders dont exist.
+    ''' </summary>
+    ''' <param name="SourceFolderPath">Source Folder path</param>
+    ''' <param name="TargetFolderPath">Target Folder path. Created if not exists</param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Shared Function FolderCopy(ByVal SourceFolderPath As String, ByVal TargetFolderPath As String) As Boolean
+        ' Recursive copy. File.Copy does not overwrite, so an existing target file stops the copy
+        ' with a message.
+        Try
+            If Not Directory.Exists(TargetFolderPath) Then
+                Directory.CreateDirectory(TargetFolderPath)
+            End If
+
+            For Each sourceFile As String In Directory.GetFiles(SourceFolderPath)
+                Dim fileName As String = Path.GetFileName(sourceFile)
+                Dim destFile As String = Path.Combine(TargetFolderPath, fileName)
+                File.Copy(sourceFile, destFile)
+            Next
+
+            ' If copying subdirectories, copy them and their contents to TargetFolderPath
+            For Each subdir As String In Directory.GetDirectories(SourceFolderPath)
+                Dim folderName As String = Path.GetFileName(subdir)
+                Dim FtargetPath As String = Path.Combine(TargetFolderPath, folderName)
+                FolderCopy(subdir, FtargetPath)
+            Next
+
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Hata :")
+            Return False
+        End Try
+        Return True
+    End Function
+    ''' <summary>
+    ''' Compress a folder
+    ''' </summary>
+    ''' <param name="DirectoryToCompress">Folder address to compress</param>
+    ''' <param name="TargetFilePath">Optional target folder address. Default is current location + ".zip"</param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Shared Function CompressDirectory(ByVal DirectoryToCompress As String, Optional ByVal TargetFilePath As String = "") As Boolean
+        Try
+            ' A missing directory returns True without creating anything.
+            If Directory.Exists(DirectoryToCompress) Then
+                If TargetFilePath = "" Then
+                    ' Example: C:\data\logs gives C:\data\logs.zip.
+                    TargetFilePath = Directory.GetParent(DirectoryToCompress).FullName & DirectoryToCompress.Replace(Directory.GetParent(DirectoryToCompress).FullName, "") & ".zip"
+                End If
+                If File.Exists(TargetFilePath) Then
+                    ' The existing target is replaced only on Yes. No returns True and keeps the
+                    ' old file.
+                    If MessageBox.Show("Dosya Mevcut. Üzerine Yazılsın mı? ", "Hata :", MessageBoxButtons.YesNo) = DialogResult.Yes Then
+                        File.Delete(TargetFilePath)
+                        System.IO.Compression.ZipFile.CreateFromDirectory(DirectoryToCompress, TargetFilePath)
+                    End If
+                Else
+                    System.IO.Compression.ZipFile.CreateFromDirectory(DirectoryToCompress, TargetFilePath)
+                End If
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Hata :")
+            Return False
+        End Try
+        Return True
+    End Function
+    ''' <summary>
+    ''' Decompresses a Zip file.
+    ''' </summary>
+    ''' <param name="ZipFile">Zip file whole path</param>
+    ''' <param name="TargetPath">Optional path to extract files.Default is current location + file name</param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Shared Function Decompress(ByVal ZipFile As String, Optional ByVal TargetPath As String = "") As Boolean
+        Try
+            ' A missing zip returns True, and nothing is extracted.
+            If File.Exists(ZipFile) Then
+                Dim f As FileInfo = New FileInfo(ZipFile)
+                Decompress(f, TargetPath)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Hata :")
+            Return False
+        End Try
+        Return True
+    End Function
+    ''' <summary>
+    ''' Decompresses a Zip file.
+    ''' </summary>
+    ''' <param name="ZipFileInfo">Zip file info</param>
+    ''' <param name="TargetPath">Optional path to extract files.Default is current location + file name</param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Shared Function Decompress(ByVal ZipFileInfo As FileInfo, Optional ByVal TargetPath As String = "") As Boolean
+        Try
+            If File.Exists(ZipFileInfo.FullName) Then
+                If TargetPath = "" Then
+                    ' Example: C:\in\data.zip gives C:\in\data. The replace is case-sensitive, so
+                    ' ".ZIP" is not removed.
+                    TargetPath = ZipFileInfo.DirectoryName & "\" & ZipFileInfo.Name.Replace(".zip", "")
+                End If
+                ' ExtractToDirectory throws if an extracted file already exists in the target. The
+                ' catch reports it.
+                System.IO.Compression.ZipFile.ExtractToDirectory(ZipFileInfo.FullName, TargetPath)
+            End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Hata :")
+            Return False
+        End Try
+        Return True
+    End Function
+#Region "GZipStream Class"
+    ''' <summary>
+    ''' GZip Compress file
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Shared Sub CompressFile()
+        ' Get address of file to compress
+        ofd.ShowDialog()
+        ' Compress File
+        CompressFile(ofd.FileName)
+    End Sub
+    ''' <summary>
+    ''' GZip Compress file
+    ''' </summary>
+    ''' <param name="FileName">File to compress</param>
+    ''' <remarks></remarks>
+    Public Shared Sub CompressFile(ByVal FileName As String)
+        ' Get compressed file info to create
+        sfd.ShowDialog()
+        Dim zipFile As FileStream = New FileStream(sfd.FileName, FileMode.Create)
+        ' leaveOpen is True, so zipFile must be closed separately. Closing zip first flushes the
+        ' gzip trailer.
+        Dim zip As GZipStream = New GZipStream(zipFile, System.IO.Compression.CompressionMode.Compress, True)
+        Dim readStream As FileStream = New System.IO.FileStream(FileName, System.IO.FileMode.Open)
+        ' A VB array bound is the last index, so a 10-byte file gets 11 slots. dataLength limits
+        ' the write to the bytes read. CInt limits input to under 2 GB.
+        Dim dataArray(CInt(readStream.Length)) As Byte
+        Dim dataLength As Integer = readStream.Read(dataArray, 0, dataArray.Length)
+        readStream.Close()
+        zip.Write(dataArray, 0, dataLength)
+        zip.Close()
+        zipFile.Close()
+    End Sub
+    ''' <summary>
+    ''' Gzip Decompress file
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Shared Sub DeCompressFile()
+        ' Get address of file to de compress
+        ofd.ShowDialog()
+        ' Decompress File
+        DeCompressFile(ofd.FileName)
+    End Sub
+    ''' <summary>
+    ''' Gzip Decompress file
+    ''' </summary>
+    ''' <param name="zipPath">File to decompress</param>
+    ''' <remarks></remarks>
+    Public Shared Sub DeCompressFile(ByVal zipPath As String)
+        ' Get  Decompressed file info to create
+        sfd.ShowDialog()
+        DeCompressFile(zipPath, sfd.FileName)
+    End Sub
+    ''' <summary>
+    ''' Gzip Decompress file
+    ''' </summary>
+    ''' <param name="zipPath">File to decompress</param>
+    ''' <param name="extractFileName">Extracted file name</param>
+    ''' <remarks></remarks>
+    Public Shared Sub DeCompressFile(ByVal zipPath As String, ByVal extractFileName As String)
+        ' Get the stream of the source file. 
+        Dim inFile As FileStream = New FileStream(zipPath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
+        ' The first pass only counts decompressed bytes, because gzip does not store the size up
+        ' front. The file is then decompressed again.
+        Dim zip As GZipStream = New GZipStream(inFile, CompressionMode.Decompress)
+        Dim curFile As Integer = 0, totalFiles As Integer = 0
+        Dim x As Byte() = New Byte(100) {}
+        Dim OK As Boolean = True
+        While (OK)
+            ' The buffer has 101 slots, but each read asks for at most 100 bytes.
+            Dim readCount As Integer = zip.Read(x, 0, 100)
+            If (readCount = 0) Then
+                OK = False
+            Else
+                curFile += readCount
+                totalFiles += readCount
+            End If
+        End While
+        ' Closing zip also closes inFile, so the file is reopened for the second pass.
+        zip.Close()
+        inFile = New IO.FileStream(zipPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        zip = New IO.Compression.GZipStream(inFile, IO.Compression.CompressionMode.Decompress)
+
+        ' Create the decompressed file. 
+        Dim ScompressData(totalFiles) As Byte
+        ' The array has totalFiles + 1 slots, and exactly totalFiles bytes are written out.
+        zip.Read(ScompressData, 0, totalFiles)
+        Dim outFile As FileStream = New FileStream(extractFileName, System.IO.FileMode.Create)
+        outFile.Write(ScompressData, 0, totalFiles)
+        outFile.Close()
+        zip.Close()
+        inFile.Close()
+
+    End Sub
+#End Region
+End Class

@@ -1,0 +1,27 @@
+Imports LorreZa.Fendanor.Diagnostics.Net
+Imports LorreZa.Fendanor.Diagnostics.Update
+Public Class frmSFMGuncelleniyor
+    Public Shared Close As Boolean = False
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+        Project.Durum = False
+        Project.Updating = False
+        Close = True
+        btnCancel.Enabled = False
+    End Sub
+
+    Private Sub frmSFMGuncelleniyor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+
+
+    End Sub
+
+    Private Sub tmDownload_Tick(sender As Object, e As EventArgs) Handles tmDownload.Tick
+        Me.Text = "Güncelleme Yapılıyor" & " (" & Fetch.FileDownloadComplatedPercent & " %)"
+        lblGuncelleme.Text = "Dosya İndiriliyor" & " (" & Fetch.FileDownloadComplatedPercent & " %)"
+        If Fetch.FileDownloadComplatedPercent > 0 AndAlso Fetch.FileDownloadComplatedPercent < 100 Then
+            pbcGuncelleme.Style = ProgressBarStyle.Blocks
+            pbcGuncelleme.Value = Fetch.FileDownloadComplatedPercent
+        Else
+            pbcGuncelleme.Style = ProgressBarStyle.Marquee
+        End If
+    End Sub
+End Class
