@@ -6,7 +6,8 @@ Imports System.IO.Compression
 ''' instead of throwing.
 ''' </summary>
 Public Class Compression
-    ' Save/Open File Dialogs
+    ' Save/Open File Dialogs, created at first use: made with the class, they would be built while
+    ' the updater unzips, beside the progress window's thread, and Mono crashes on the two.
     Private Shared sfd As SaveFileDialog
     Private Shared ofd As OpenFileDialog
     ''' <summary>
@@ -205,6 +206,7 @@ Public Class Compression
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Sub CompressFile()
+        If ofd Is Nothing Then ofd = New OpenFileDialog
         ' Get address of file to compress
         ofd.ShowDialog()
         ' Compress File
@@ -216,6 +218,7 @@ Public Class Compression
     ''' <param name="FileName">File to compress</param>
     ''' <remarks></remarks>
     Public Shared Sub CompressFile(ByVal FileName As String)
+        If sfd Is Nothing Then sfd = New SaveFileDialog
         ' Get compressed file info to create
         sfd.ShowDialog()
         Dim zipFile As FileStream = New FileStream(sfd.FileName, FileMode.Create)
@@ -237,6 +240,7 @@ Public Class Compression
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Sub DeCompressFile()
+        If ofd Is Nothing Then ofd = New OpenFileDialog
         ' Get address of file to de compress
         ofd.ShowDialog()
         ' Decompress File
@@ -248,6 +252,7 @@ Public Class Compression
     ''' <param name="zipPath">File to decompress</param>
     ''' <remarks></remarks>
     Public Shared Sub DeCompressFile(ByVal zipPath As String)
+        If sfd Is Nothing Then sfd = New SaveFileDialog
         ' Get  Decompressed file info to create
         sfd.ShowDialog()
         DeCompressFile(zipPath, sfd.FileName)

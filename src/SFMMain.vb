@@ -34,6 +34,8 @@ Module SFMMain
         Project.LinkName = "LORLAREN"
 
         Project.RemoteConfigUri = "https://updates.example/V15/KurulumDosyalari/SFMVersiyon.xml"
+        ' SFM_REMOTE_CONFIG_URI, when set, points the manifest's address elsewhere.
+        If Environment.GetEnvironmentVariable("SFM_REMOTE_CONFIG_URI") <> "" Then Project.RemoteConfigUri = Environment.GetEnvironmentVariable("SFM_REMOTE_CONFIG_URI")
         Project.BaseUri = "https://updates.example/V15/KurulumDosyalari/"
 
         Project.DosyaYolu = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
@@ -98,6 +100,8 @@ Module SFMMain
     Private Sub ShowUpdatetingThread()
         fUpdatingThread = Nothing
         fUpdatingThread = New Thread(New ThreadStart(AddressOf UpdatingAlert))
+        ' A background thread: the window does not keep the program alive once Main has ended.
+        fUpdatingThread.IsBackground = True
         fUpdatingThread.Start()
     End Sub
     Private Sub UpdatingAlert()

@@ -10,8 +10,8 @@ Public Class frmSFMGuncelleniyor
     End Sub
 
     Private Sub frmSFMGuncelleniyor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
-
+        ' Each update opens a new window: an İptal pressed in an earlier one does not stop it.
+        Close = False
     End Sub
 
     Private Sub tmDownload_Tick(sender As Object, e As EventArgs) Handles tmDownload.Tick

@@ -18,8 +18,7 @@ Public Class frmSFMRestore
         MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
     ''' <summary>
-    ''' FileName is relative. With the default shell execution, Process.Start finds the program
-    ''' through WorkingDirectory, so both must stay in step with the Exists check.
+    ''' FileName is the full path that the Exists check tests; WorkingDirectory is its folder.
     ''' </summary>
     Private Sub ApplicationStart(sender As Object, e As EventArgs)
         Dim uygulamayolu As String = Project.ApplicationPath + "\" + Project.ExecutableFileName + ".exe"
@@ -28,7 +27,7 @@ Public Class frmSFMRestore
             Dim proc As New ProcessStartInfo()
 
             proc.WorkingDirectory = Project.ApplicationPath
-            proc.FileName = Project.ExecutableFileName + ".exe"
+            proc.FileName = uygulamayolu
             Process.Start(proc)
             Application.Exit()
         Else
