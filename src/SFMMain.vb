@@ -100,8 +100,6 @@ Module SFMMain
     Private Sub ShowUpdatetingThread()
         fUpdatingThread = Nothing
         fUpdatingThread = New Thread(New ThreadStart(AddressOf UpdatingAlert))
-        ' A background thread: the window does not keep the program alive once Main has ended.
-        fUpdatingThread.IsBackground = True
         fUpdatingThread.Start()
     End Sub
     Private Sub UpdatingAlert()

@@ -109,6 +109,7 @@ Public Class Updater
             Try
                 Project.Durum = True
                 Update(Project.DefaultPath)
+                AutoUpdateManager.UpdatingNow = False
             Catch e As Exception
                 _updating = False
                 Thread.Sleep(2000)
