@@ -22,7 +22,7 @@ Public Class Compression
             ' paths(1) has two slots. The second stays Nothing, and the Exists checks skip it.
             Dim paths(1) As String
             paths(0) = PathToCompress
-            Compress(paths, TargetFilePath)
+            Return Compress(paths, TargetFilePath)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Hata :")
             Return False
@@ -39,6 +39,7 @@ Public Class Compression
     Public Shared Function Compress(ByVal PathsToCompress() As String, Optional ByVal TargetFilePath As String = "") As Boolean
         ' Items are staged in a folder under the Templates special folder, zipped, and then the
         ' staging folder is deleted.
+        Dim Compressed As Boolean = True
         Try
             Dim SelectedFolder As String = ""
 
@@ -50,9 +51,9 @@ Public Class Compression
                         ' The default target is the first folder path plus ".zip", e.g.
                         ' C:\data\logs gives C:\data\logs.zip.
                         If TargetFilePath = "" Then TargetFilePath = PathsToCompress(i) & ".zip"
-                        ' Only the first entry names and creates the staging folder. An existing
+                        ' Only the first folder names and creates the staging folder. An existing
                         ' folder with that name is deleted first.
-                        If i = 0 Then
+                        If SelectedFolder = "" Then
                             SelectedFolder = Environment.GetFolderPath(Environment.SpecialFolder.Templates) & "\" & d.Name
                             If Directory.Exists(SelectedFolder) Then Directory.Delete(SelectedFolder, True)
                             Directory.CreateDirectory(SelectedFolder)
@@ -60,16 +61,16 @@ Public Class Compression
                         End If
                         ' Each folder goes into a subfolder named after itself, so the zip keeps
                         ' the folder name as its top level.
-                        FolderCopy(PathsToCompress(i), SelectedFolder & "\" & d.Name)
+                        If Not FolderCopy(PathsToCompress(i), SelectedFolder & "\" & d.Name) Then Compressed = False
                     End If
                 Next
                 For i As Integer = 0 To PathsToCompress.Length - 1 ' For Files
                     If File.Exists(PathsToCompress(i)) Then
                         Dim f As FileInfo = New FileInfo(PathsToCompress(i))
-                        ' Example: C:\in\report.txt gives C:\in\report.zip.
-                        If TargetFilePath = "" Then TargetFilePath = f.FullName.Replace(f.Extension, ".zip")
+                        ' Example: C:\in\report.txt gives C:\in\report.zip, and C:\in\README C:\in\README.zip.
+                        If TargetFilePath = "" Then TargetFilePath = Path.ChangeExtension(f.FullName, ".zip")
                         If SelectedFolder = "" Then
-                            SelectedFolder = Environment.GetFolderPath(Environment.SpecialFolder.Templates) & "\" & f.Name.Replace(f.Extension, "")
+                            SelectedFolder = Environment.GetFolderPath(Environment.SpecialFolder.Templates) & "\" & Path.GetFileNameWithoutExtension(f.Name)
                             If Directory.Exists(SelectedFolder) Then Directory.Delete(SelectedFolder, True)
                             Directory.CreateDirectory(SelectedFolder)
                         End If
@@ -78,16 +79,16 @@ Public Class Compression
                         File.Copy(f.FullName, SelectedFolder & "\" & f.Name)
                     End If
                 Next
-                ' If the user declines to overwrite, the old zip stays, but the staging folder is
-                ' still deleted and True is returned.
-                CompressDirectory(SelectedFolder, TargetFilePath)
+                ' A failed copy leaves no zip and returns False. If the user declines to overwrite,
+                ' the old zip stays, but the staging folder is still deleted and True is returned.
+                Compressed = Compressed AndAlso CompressDirectory(SelectedFolder, TargetFilePath)
                 Directory.Delete(SelectedFolder, True)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Hata :")
             Return False
         End Try
-        Return True
+        Return Compressed
     End Function
     ''' <summary>
     ''' Copies Folder into another folder even if the folders dont exist.
@@ -167,7 +168,7 @@ Public Class Compression
             ' A missing zip returns True, and nothing is extracted.
             If File.Exists(ZipFile) Then
                 Dim f As FileInfo = New FileInfo(ZipFile)
-                Decompress(f, TargetPath)
+                Return Decompress(f, TargetPath)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Hata :")
@@ -289,8 +290,13 @@ Public Class Compression
 
         ' Create the decompressed file. 
         Dim ScompressData(totalFiles) As Byte
-        ' The array has totalFiles + 1 slots, and exactly totalFiles bytes are written out.
-        zip.Read(ScompressData, 0, totalFiles)
+        ' The array has totalFiles + 1 slots, and exactly totalFiles bytes are written out. A Read
+        ' may return fewer bytes than asked, so it is repeated until it returns none.
+        Dim readTotal As Integer = 0, lastRead As Integer = 0
+        Do
+            lastRead = zip.Read(ScompressData, readTotal, totalFiles - readTotal)
+            readTotal += lastRead
+        Loop While lastRead > 0
         Dim outFile As FileStream = New FileStream(extractFileName, System.IO.FileMode.Create)
         outFile.Write(ScompressData, 0, totalFiles)
         outFile.Close()

@@ -123,13 +123,14 @@ Module SFMMain
     End Sub
     ''' <summary>
     ''' Aborting the dialog thread ends its ShowDialog, and its Finally then disposes the form. Join
-    ''' waits for that. The second null check covers the Finally clearing the field between the two
-    ''' lines.
+    ''' waits for that. The thread is read once, so the Finally clearing the field meanwhile leaves
+    ''' Abort and Join a thread to act on.
     ''' </summary>
     Private Sub CloseUpdatetingAlert()
-        If Not IsNothing(fUpdatingThread) Then
-            fUpdatingThread.Abort()
-            If Not IsNothing(fUpdatingThread) Then fUpdatingThread.Join()
+        Dim updatingThread As Thread = fUpdatingThread
+        If Not IsNothing(updatingThread) Then
+            updatingThread.Abort()
+            updatingThread.Join()
         End If
     End Sub
 
@@ -151,9 +152,10 @@ Module SFMMain
         End Try
     End Sub
     Private Sub CloseLoadingAlert()
-        If Not IsNothing(fLoadingThread) Then
-            fLoadingThread.Abort()
-            If Not IsNothing(fLoadingThread) Then fLoadingThread.Join()
+        Dim loadingThread As Thread = fLoadingThread
+        If Not IsNothing(loadingThread) Then
+            loadingThread.Abort()
+            loadingThread.Join()
         End If
     End Sub
 

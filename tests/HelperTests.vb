@@ -4,15 +4,17 @@ Imports LorreZa.Utils
 Public Class CompressionTests
     ReadOnly _folder As String = NewHome()
 
-    <Fact>
-    Public Sub CompressKeepsTheFolderAsTopLevelAndDecompressGivesItBack()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub CompressKeepsTheFolderAsTopLevelAndDecompressGivesItBack(fileFirst As Boolean)
         Dim data = Directory.CreateDirectory(Path.Combine(_folder, "data", "logs")).Parent.FullName
         File.WriteAllText(Path.Combine(data, "logs", "a.txt"), "a")
         Dim report = Path.Combine(_folder, "report.txt")
         File.WriteAllText(report, "r")
         Assert.Empty(RunWindows(
             Sub()
-                Assert.True(Compression.Compress({data, report}))
+                Assert.True(Compression.Compress(If(fileFirst, {report, data}, {data, report})))
                 Directory.Delete(data, True)
                 Assert.True(Compression.Decompress(data & ".zip"))
             End Sub))
@@ -21,13 +23,41 @@ Public Class CompressionTests
     End Sub
 
     <Fact>
-    Public Sub CompressDirectoryNamesTheZipAfterTheFolder()
+    Public Sub TheZipIsNamedAfterTheFolderOrTheFileWithoutItsExtension()
+        Dim logs = Directory.CreateDirectory(Path.Combine(_folder, "logs")).FullName
+        Dim readme = Path.Combine(logs, "README")
+        File.WriteAllText(readme, "r")
+        Assert.Empty(RunWindows(
+            Sub()
+                Assert.True(Compression.CompressDirectory(logs))
+                Assert.True(Compression.Compress(readme))
+            End Sub))
+        For Each zipFile In {logs & ".zip", readme & ".zip"}
+            Using zip = IO.Compression.ZipFile.OpenRead(zipFile)
+                Assert.Equal({"README"}, zip.Entries.Select(Function(entry) entry.FullName))
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CompressReportsAFolderItCannotStageAndAZipItCannotWrite()
+        Dim first = Directory.CreateDirectory(Path.Combine(_folder, "1", "logs")).FullName
+        Dim second = Directory.CreateDirectory(Path.Combine(_folder, "2", "logs")).FullName
+        File.WriteAllText(Path.Combine(first, "a.txt"), "1")
+        File.WriteAllText(Path.Combine(second, "a.txt"), "2")
+        Assert.Equal({"Hata :"}, RunWindows(Sub() Assert.False(Compression.Compress({first, second}))))
+        Assert.False(File.Exists(first & ".zip"))
+
+        Dim target = Path.Combine(_folder, "missing", "logs.zip")
+        Assert.Equal({"Hata :"}, RunWindows(Sub() Assert.False(Compression.Compress(first, target))))
+    End Sub
+
+    <Fact>
+    Public Sub DecompressReportsFilesThatAlreadyExist()
         Dim logs = Directory.CreateDirectory(Path.Combine(_folder, "logs")).FullName
         File.WriteAllText(Path.Combine(logs, "a.txt"), "a")
-        Assert.Empty(RunWindows(Sub() Assert.True(Compression.CompressDirectory(logs))))
-        Using zip = ZipFile.OpenRead(logs & ".zip")
-            Assert.Equal({"a.txt"}, zip.Entries.Select(Function(entry) entry.FullName))
-        End Using
+        ZipFile.CreateFromDirectory(logs, logs & ".zip")
+        Assert.Equal({"Hata :"}, RunWindows(Sub() Assert.False(Compression.Decompress(logs & ".zip", logs))))
     End Sub
 
     <Fact>

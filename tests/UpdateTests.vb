@@ -56,12 +56,13 @@ End Class
 ''' </summary>
 Public Class UpdaterTests
     Implements IDisposable
+    ReadOnly _home As String = NewHome()
     ReadOnly _server As HttpListener
     Dim _cancel As Boolean
 
     Public Sub New()
         Dim manifestUri As String = Nothing
-        _server = StartServer(NewHome(), 2, manifestUri)
+        _server = StartServer(_home, 2, manifestUri)
         SetProjectAsMain(manifestUri)
         AddHandler AutoUpdateManager.OnUpdateProcessStarted, AddressOf ShowProgress
     End Sub
@@ -107,5 +108,16 @@ Public Class UpdaterTests
         Assert.True(File.Exists(Path.Combine(InstallFolder, "lorlaren.exe")))
         Assert.Equal(100, Fetch.FileDownloadComplatedPercent)
         Assert.True(Project.Durum)
+    End Sub
+
+    <Theory>
+    <InlineData(Nothing)>
+    <InlineData("not a zip")>
+    Public Sub AFailedInstallLeavesTheStatusOffForTheMaintenanceWindow(payload As String)
+        Dim zip = Path.Combine(_home, "server", "SFMVersiyon.zip")
+        File.Delete(zip)
+        If payload IsNot Nothing Then File.WriteAllText(zip, payload)
+        Assert.Equal({"Hata :"}, RunWindows(Sub() Call New Updater().Check(Nothing)))
+        Assert.False(Project.Durum)
     End Sub
 End Class

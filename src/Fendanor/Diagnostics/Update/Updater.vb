@@ -154,10 +154,14 @@ Public Class Updater
             If System.Text.RegularExpressions.Regex.IsMatch(_remoteConfig.Payloads, "\.zip") Then
                 Try
                     Dim ZipPayload As String = Path.Combine(Project.DosyaAdi, _remoteConfig.Payloads)
-                    Compression.Decompress(ZipPayload, info.DirectoryName)
+                    If Not Compression.Decompress(ZipPayload, info.DirectoryName) Then
+                        Project.Durum = False
+                        Exit Sub
+                    End If
                     File.Delete(ZipPayload)
                 Catch ex As Exception
                     MessageBox.Show(ex.Message, "Hata :")
+                    Project.Durum = False
                     Exit Sub
                 End Try
             End If
@@ -185,6 +189,7 @@ Public Class Updater
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Hata :")
+            Project.Durum = False
         End Try
     End Sub
     Private Sub WaitForDeleteFile(fullPath As String, action As Action(Of String))
