@@ -270,17 +270,16 @@ Public Class Compression
         ' The first pass only counts decompressed bytes, because gzip does not store the size up
         ' front. The file is then decompressed again.
         Dim zip As GZipStream = New GZipStream(inFile, CompressionMode.Decompress)
-        Dim curFile As Integer = 0, totalFiles As Integer = 0
-        Dim x As Byte() = New Byte(100) {}
+        Dim totalBytes As Integer = 0
+        Dim buffer As Byte() = New Byte(100) {}
         Dim OK As Boolean = True
         While (OK)
             ' The buffer has 101 slots, but each read asks for at most 100 bytes.
-            Dim readCount As Integer = zip.Read(x, 0, 100)
+            Dim readCount As Integer = zip.Read(buffer, 0, 100)
             If (readCount = 0) Then
                 OK = False
             Else
-                curFile += readCount
-                totalFiles += readCount
+                totalBytes += readCount
             End If
         End While
         ' Closing zip also closes inFile, so the file is reopened for the second pass.
@@ -289,16 +288,16 @@ Public Class Compression
         zip = New IO.Compression.GZipStream(inFile, IO.Compression.CompressionMode.Decompress)
 
         ' Create the decompressed file. 
-        Dim ScompressData(totalFiles) As Byte
-        ' The array has totalFiles + 1 slots, and exactly totalFiles bytes are written out. A Read
+        Dim decompressedData(totalBytes) As Byte
+        ' The array has totalBytes + 1 slots, and exactly totalBytes bytes are written out. A Read
         ' may return fewer bytes than asked, so it is repeated until it returns none.
         Dim readTotal As Integer = 0, lastRead As Integer = 0
         Do
-            lastRead = zip.Read(ScompressData, readTotal, totalFiles - readTotal)
+            lastRead = zip.Read(decompressedData, readTotal, totalBytes - readTotal)
             readTotal += lastRead
         Loop While lastRead > 0
         Dim outFile As FileStream = New FileStream(extractFileName, System.IO.FileMode.Create)
-        outFile.Write(ScompressData, 0, totalFiles)
+        outFile.Write(decompressedData, 0, totalBytes)
         outFile.Close()
         zip.Close()
         inFile.Close()

@@ -1,17 +1,17 @@
 Imports LorreZa.Fendanor.Diagnostics.Net
 Imports LorreZa.Fendanor.Diagnostics.Update
 Public Class frmSFMGuncelleniyor
-    Public Shared Close As Boolean = False
+    Public Shared Cancelled As Boolean = False
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Project.Durum = False
         Project.Updating = False
-        Close = True
+        Cancelled = True
         btnCancel.Enabled = False
     End Sub
 
     Private Sub frmSFMGuncelleniyor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Each update opens a new window: an İptal pressed in an earlier one does not stop it.
-        Close = False
+        Cancelled = False
     End Sub
 
     Private Sub tmDownload_Tick(sender As Object, e As EventArgs) Handles tmDownload.Tick

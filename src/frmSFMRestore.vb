@@ -6,7 +6,7 @@ Public Class frmSFMRestore
     ''' With Durum set the window runs unattended. The final Exit also covers the case where the
     ''' program is missing and the install offer is declined.
     ''' </summary>
-    Private Sub frmSFMRemove_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmSFMRestore_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If Project.Durum Then
             RepairShortcuts(sender, e)
             ApplicationStart(sender, e)
@@ -53,9 +53,9 @@ Public Class frmSFMRestore
     ''' </summary>
     Private Sub RemoveShortcuts()
         Try
-            Dim desktpoppath As String = My.Computer.FileSystem.SpecialDirectories.Desktop
-            If System.IO.File.Exists(desktpoppath + "\" + Project.LinkName + ".lnk") Then
-                System.IO.File.Delete(desktpoppath + "\" + Project.LinkName + ".lnk")
+            Dim desktopPath As String = My.Computer.FileSystem.SpecialDirectories.Desktop
+            If System.IO.File.Exists(desktopPath + "\" + Project.LinkName + ".lnk") Then
+                System.IO.File.Delete(desktopPath + "\" + Project.LinkName + ".lnk")
             End If
             Me.BringToFront()
         Catch ex As Exception
@@ -73,8 +73,8 @@ Public Class frmSFMRestore
             If File.Exists(uygulamayolu) Then
                 Dim shell As Object = CreateObject("WScript.Shell")
                 shell = CreateObject("WScript.Shell")
-                Dim desktpoppath = shell.SpecialFolders("Desktop")
-                Dim shortcutmasa = shell.CreateShortcut(desktpoppath & "\" & Project.LinkName & ".lnk")
+                Dim desktopPath = shell.SpecialFolders("Desktop")
+                Dim shortcutmasa = shell.CreateShortcut(desktopPath & "\" & Project.LinkName & ".lnk")
                 With shortcutmasa
                     .TargetPath = shell.ExpandEnvironmentStrings(uygulamayolu)
                     .WorkingDirectory = shell.ExpandEnvironmentStrings(Project.ApplicationPath)
@@ -149,7 +149,7 @@ Public Class frmSFMRestore
     End Function
 
 
-    Private Sub tmRepove_Tick(sender As Object, e As EventArgs) Handles tmRestore.Tick
+    Private Sub tmRestore_Tick(sender As Object, e As EventArgs) Handles tmRestore.Tick
         Application.Exit()
     End Sub
 
@@ -158,15 +158,15 @@ Public Class frmSFMRestore
     ''' Nothing is downloaded unless the removal fully succeeded.
     ''' </summary>
     Private Sub btnReInstall_Click(sender As Object, e As EventArgs) Handles btnReInstall.Click
-        Dim device As Updater
+        Dim updater As Updater
         If RemoveAll() = False Then
             Exit Sub
         End If
-        device = New Updater
+        updater = New Updater
         Try
             ' The window stays hidden while the updater runs and comes back only on failure.
             Me.Hide()
-            device.Check(Nothing)
+            updater.Check(Nothing)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Hata", MessageBoxButtons.OK, MessageBoxIcon.Error)

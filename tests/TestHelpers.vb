@@ -80,7 +80,7 @@ Friend Module TestHelpers
         Project.DosyaYolu = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
         Project.ApplicationPath = Project.DosyaYolu & "\" & Project.DosyaAdi
         Project.Durum = False
-        frmSFMGuncelleniyor.Close = False
+        frmSFMGuncelleniyor.Cancelled = False
     End Sub
 
     ''' <summary>

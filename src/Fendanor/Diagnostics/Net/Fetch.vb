@@ -46,7 +46,7 @@ Public Class Fetch
                 Dim buffer(8191) As Byte
                 Dim count As Integer = stream.Read(buffer, 0, buffer.Length)
                 While count > 0
-                    If frmSFMGuncelleniyor.Close Then Return Nothing
+                    If frmSFMGuncelleniyor.Cancelled Then Return Nothing
                     body.Write(buffer, 0, count)
                     If response.ContentLength > 0 Then FileDownloadComplatedPercent = CInt(body.Length * 100 \ response.ContentLength)
                     count = stream.Read(buffer, 0, buffer.Length)
