@@ -4,7 +4,7 @@
 Public NotInheritable Class AutoUpdateManager
 
     Public Shared Event OnUpdateProcessStarted As EventHandler(Of EventArgs)
-    Public Shared Event OnUpdateProcessStoped As EventHandler(Of EventArgs)
+    Public Shared Event OnUpdateProcessStopped As EventHandler(Of EventArgs)
     Private Shared fUpdating As Boolean = False
 
     Private Sub New()
@@ -16,20 +16,20 @@ Public NotInheritable Class AutoUpdateManager
         End Get
         Set(ByVal value As Boolean)
             ' Each set mirrors the value into Project.Updating. True raises Started and False
-            ' raises Stoped, even when the value has not changed.
+            ' raises Stopped, even when the value has not changed.
             fUpdating = value
             Project.Updating = value
             If fUpdating Then
                 RaiseUpdateProcessStartedEvent()
             Else
-                RaiseUpdateProcessStopedEvent()
+                RaiseUpdateProcessStoppedEvent()
             End If
 
         End Set
     End Property
 
-    Public Shared Sub RaiseUpdateProcessStopedEvent()
-        RaiseEvent OnUpdateProcessStoped(Nothing, New EventArgs)
+    Public Shared Sub RaiseUpdateProcessStoppedEvent()
+        RaiseEvent OnUpdateProcessStopped(Nothing, New EventArgs)
     End Sub
 
     Public Shared Sub RaiseUpdateProcessStartedEvent()

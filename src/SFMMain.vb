@@ -9,9 +9,9 @@ Imports System.IO
 ''' </summary>
 Module SFMMain
 
-    Delegate Function SetEnvirenmentForXtraReportDelegate() As Boolean
+    Delegate Function SetEnvironmentForXtraReportDelegate() As Boolean
 
-    Public Function SetEnvirenmentForXtraReportDel() As Boolean
+    Public Function SetEnvironmentForXtraReportDel() As Boolean
 
     End Function
 
@@ -57,10 +57,10 @@ Module SFMMain
         ' Removing each handler before adding it keeps it attached once. The events are Shared, so
         ' a handler added twice would fire twice.
         RemoveHandler AutoUpdateManager.OnUpdateProcessStarted, AddressOf AutoUpdateManager_OnUpdateProcessStarted
-        RemoveHandler AutoUpdateManager.OnUpdateProcessStoped, AddressOf AutoUpdateManager_OnUpdateProcessStoped
+        RemoveHandler AutoUpdateManager.OnUpdateProcessStopped, AddressOf AutoUpdateManager_OnUpdateProcessStopped
 
         AddHandler AutoUpdateManager.OnUpdateProcessStarted, AddressOf AutoUpdateManager_OnUpdateProcessStarted
-        AddHandler AutoUpdateManager.OnUpdateProcessStoped, AddressOf AutoUpdateManager_OnUpdateProcessStoped
+        AddHandler AutoUpdateManager.OnUpdateProcessStopped, AddressOf AutoUpdateManager_OnUpdateProcessStopped
 
         Dim updater As New Fendanor.Diagnostics.Update.Updater
 
@@ -81,10 +81,10 @@ Module SFMMain
 
     End Sub
     Private Sub AutoUpdateManager_OnUpdateProcessStarted(ByVal sender As Object, ByVal e As EventArgs)
-        ShowUpdatetingThread()
+        ShowUpdatingThread()
     End Sub
-    Private Sub AutoUpdateManager_OnUpdateProcessStoped(ByVal sender As Object, ByVal e As EventArgs)
-        CloseUpdatetingAlert()
+    Private Sub AutoUpdateManager_OnUpdateProcessStopped(ByVal sender As Object, ByVal e As EventArgs)
+        CloseUpdatingAlert()
     End Sub
 
 
@@ -97,7 +97,7 @@ Module SFMMain
     ''' The waiting window runs its own modal loop on a separate thread, so it does not block the
     ''' thread that raised the start event.
     ''' </summary>
-    Private Sub ShowUpdatetingThread()
+    Private Sub ShowUpdatingThread()
         fUpdatingThread = Nothing
         fUpdatingThread = New Thread(New ThreadStart(AddressOf UpdatingAlert))
         fUpdatingThread.Start()
@@ -116,7 +116,7 @@ Module SFMMain
                 frm.Dispose()
                 frm = Nothing
             End If
-            ' Clearing the shared reference when the dialog ends leaves CloseUpdatetingAlert
+            ' Clearing the shared reference when the dialog ends leaves CloseUpdatingAlert
             ' nothing to stop.
             If Not IsNothing(fUpdatingThread) Then fUpdatingThread = Nothing
         End Try
@@ -126,7 +126,7 @@ Module SFMMain
     ''' waits for that. The thread is read once, so the Finally clearing the field meanwhile leaves
     ''' Abort and Join a thread to act on.
     ''' </summary>
-    Private Sub CloseUpdatetingAlert()
+    Private Sub CloseUpdatingAlert()
         Dim updatingThread As Thread = fUpdatingThread
         If Not IsNothing(updatingThread) Then
             updatingThread.Abort()
@@ -167,7 +167,7 @@ Module SFMMain
     ''' Resets attributes such as ReadOnly on every file, recursively, so the later delete does not
     ''' fail on them. Per-file errors are ignored.
     ''' </summary>
-    Private Sub SetDirectoryFilesAttiributes(ByVal DirectoryPath As String)
+    Private Sub SetDirectoryFilesAttributes(ByVal DirectoryPath As String)
         If Directory.Exists(DirectoryPath) Then
 
             For Each item As String In Directory.GetFiles(DirectoryPath)
@@ -177,7 +177,7 @@ Module SFMMain
                 End Try
             Next
             For Each item As String In Directory.GetDirectories(DirectoryPath)
-                SetDirectoryFilesAttiributes(item)
+                SetDirectoryFilesAttributes(item)
             Next
         End If
     End Sub
@@ -190,7 +190,7 @@ Module SFMMain
     ''' Attributes are reset on the whole ApplicationPath, but only its "work" subfolder is deleted.
     ''' </summary>
     Private Sub SaltOkunurTemizleme()
-        SetDirectoryFilesAttiributes(Project.ApplicationPath)
+        SetDirectoryFilesAttributes(Project.ApplicationPath)
         DeleteDirectory(Project.ApplicationPath & "\work")
     End Sub
 End Module

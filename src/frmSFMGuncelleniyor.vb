@@ -15,11 +15,11 @@ Public Class frmSFMGuncelleniyor
     End Sub
 
     Private Sub tmDownload_Tick(sender As Object, e As EventArgs) Handles tmDownload.Tick
-        Me.Text = "Güncelleme Yapılıyor" & " (" & Fetch.FileDownloadComplatedPercent & " %)"
-        lblGuncelleme.Text = "Dosya İndiriliyor" & " (" & Fetch.FileDownloadComplatedPercent & " %)"
-        If Fetch.FileDownloadComplatedPercent > 0 AndAlso Fetch.FileDownloadComplatedPercent < 100 Then
+        Me.Text = "Güncelleme Yapılıyor" & " (" & Fetch.FileDownloadCompletedPercent & " %)"
+        lblGuncelleme.Text = "Dosya İndiriliyor" & " (" & Fetch.FileDownloadCompletedPercent & " %)"
+        If Fetch.FileDownloadCompletedPercent > 0 AndAlso Fetch.FileDownloadCompletedPercent < 100 Then
             pbcGuncelleme.Style = ProgressBarStyle.Blocks
-            pbcGuncelleme.Value = Fetch.FileDownloadComplatedPercent
+            pbcGuncelleme.Value = Fetch.FileDownloadCompletedPercent
         Else
             pbcGuncelleme.Style = ProgressBarStyle.Marquee
         End If

@@ -106,7 +106,7 @@ Public Class UpdaterTests
         _cancel = False
         Assert.Empty(RunWindows(Sub() Call New Updater().Check(Nothing)))
         Assert.True(File.Exists(Path.Combine(InstallFolder, "lorlaren.exe")))
-        Assert.Equal(100, Fetch.FileDownloadComplatedPercent)
+        Assert.Equal(100, Fetch.FileDownloadCompletedPercent)
         Assert.True(Project.Durum)
     End Sub
 

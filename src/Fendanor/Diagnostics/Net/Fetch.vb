@@ -5,10 +5,10 @@ Imports System.Threading
 Namespace Fendanor.Diagnostics.Net
 ''' <summary>
 ''' HTTP downloads for the updater: Load for the manifest, with retries, and the Shared Get for
-''' the payload, which the progress window follows through FileDownloadComplatedPercent.
+''' the payload, which the progress window follows through FileDownloadCompletedPercent.
 ''' </summary>
 Public Class Fetch
-    Public Shared FileDownloadComplatedPercent As Integer = 0
+    Public Shared FileDownloadCompletedPercent As Integer = 0
     Public Property Retries As Integer
     ''' <summary>Milliseconds to wait before the next try.</summary>
     Public Property RetrySleep As Integer
@@ -39,7 +39,7 @@ Public Class Fetch
     ''' Returns Nothing when the download fails or the progress window's İptal is pressed.
     ''' </summary>
     Public Shared Function [Get](url As String) As Byte()
-        FileDownloadComplatedPercent = 0
+        FileDownloadCompletedPercent = 0
         Try
             Using response As WebResponse = WebRequest.Create(url).GetResponse(),
                   stream As Stream = response.GetResponseStream(), body As New MemoryStream
@@ -48,10 +48,10 @@ Public Class Fetch
                 While count > 0
                     If frmSFMGuncelleniyor.Cancelled Then Return Nothing
                     body.Write(buffer, 0, count)
-                    If response.ContentLength > 0 Then FileDownloadComplatedPercent = CInt(body.Length * 100 \ response.ContentLength)
+                    If response.ContentLength > 0 Then FileDownloadCompletedPercent = CInt(body.Length * 100 \ response.ContentLength)
                     count = stream.Read(buffer, 0, buffer.Length)
                 End While
-                FileDownloadComplatedPercent = 100
+                FileDownloadCompletedPercent = 100
                 Return body.ToArray()
             End Using
         Catch ex As Exception
