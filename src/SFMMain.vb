@@ -89,7 +89,6 @@ Module SFMMain
 
 
     Private Sub ShowLoadingAlert()
-        fLoadingThread = Nothing
         fLoadingThread = New Thread(New ThreadStart(AddressOf LoadingAlert))
         fLoadingThread.Start()
     End Sub
@@ -98,7 +97,6 @@ Module SFMMain
     ''' thread that raised the start event.
     ''' </summary>
     Private Sub ShowUpdatingThread()
-        fUpdatingThread = Nothing
         fUpdatingThread = New Thread(New ThreadStart(AddressOf UpdatingAlert))
         fUpdatingThread.Start()
     End Sub

@@ -72,7 +72,6 @@ Public Class frmSFMRestore
             uygulamayolu = Project.ApplicationPath + "\" + Project.ExecutableFileName + ".exe"
             If File.Exists(uygulamayolu) Then
                 Dim shell As Object = CreateObject("WScript.Shell")
-                shell = CreateObject("WScript.Shell")
                 Dim desktopPath = shell.SpecialFolders("Desktop")
                 Dim shortcutmasa = shell.CreateShortcut(desktopPath & "\" & Project.LinkName & ".lnk")
                 With shortcutmasa
@@ -132,9 +131,6 @@ Public Class frmSFMRestore
                 System.IO.Directory.Delete(appPath, True)
             End If
 
-            If System.IO.Directory.Exists(Project.ApplicationPath) Then
-                System.IO.Directory.Delete(Project.ApplicationPath, True)
-            End If
             If System.IO.Directory.Exists(Project.ApplicationPath) Then
                 System.IO.Directory.Delete(Project.ApplicationPath, True)
             End If

@@ -17,8 +17,7 @@ Public Class DateTimeHelper
     Public Shared ReadOnly Property SeedDateForTime() As DateTime
         Get
             ' A fixed day for time-only values, so that equal times compare and store equal.
-            Dim value As DateTime = New DateTime(1901, 1, 1)
-            Return value
+            Return New DateTime(1901, 1, 1)
         End Get
     End Property
 #End Region

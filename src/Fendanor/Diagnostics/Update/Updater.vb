@@ -6,7 +6,6 @@ Imports System.Text.RegularExpressions
 Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports System.Runtime.Remoting
-Imports LorreZa.Fendanor.Diagnostics.Reflection
 
 Namespace Fendanor.Diagnostics.Update
 Public Class Updater
@@ -28,8 +27,7 @@ Public Class Updater
             If (Not info.Exists) Then
                 Return
             End If
-            Dim ReadLocalconfig As String = File.ReadAllText(info.FullName)
-            _localConfig = New Manifest(ReadLocalconfig)
+            _localConfig = New Manifest(File.ReadAllText(info.FullName))
             Project.Version = _localConfig.Version
             Project.SecurityToken = _localConfig.SecurityToken
             Project.CheckInterval = _localConfig.CheckInterval
@@ -40,8 +38,7 @@ Public Class Updater
         If (Not configFile.Exists) Then
             Return
         End If
-        Dim ReadLocalconfig As String = File.ReadAllText(configFile.FullName)
-        _localConfig = New Manifest(ReadLocalconfig)
+        _localConfig = New Manifest(File.ReadAllText(configFile.FullName))
     End Sub
     Public Sub StartMonitoring()
         _timer = New System.Threading.Timer(AddressOf Check, Nothing, 60000, Project.CheckInterval * 1000)
@@ -141,7 +138,7 @@ Public Class Updater
                 End Try
             End If
             Directory.CreateDirectory(Project.DosyaAdi)
-            Dim remoteFileUri = Convert.ToString(_remoteConfig.BaseUri) & _remoteConfig.Payloads
+            Dim remoteFileUri = _remoteConfig.BaseUri & _remoteConfig.Payloads
             Dim data = Fetch.[Get](remoteFileUri)
             If data Is Nothing Then
                 Throw New Exception("Fetch failed.")
@@ -173,7 +170,6 @@ Public Class Updater
             End If
             Dim ExeDosyaYeri = DosyaYeri.DirectoryName
             Dim WshShell, oShellLink As Object
-            WshShell = CreateObject("WScript.Shell")
             WshShell = CreateObject("WScript.Shell")
 
             Dim DesktopPath = WshShell.SpecialFolders("Desktop")
