@@ -24,7 +24,7 @@ Module SFMMain
         Project.Version = 0
         Project.CheckInterval = 1
         Project.SecurityToken = "YOUR-SECURITY-TOKEN"
-        Project.AutoUpdate = "1"
+        Project.AutoUpdate = True
         Project.DefaultConfigFile = "update.xml"
         Project.Payload = "SFMVersiyon.zip"
         Project.DefaultPath = False

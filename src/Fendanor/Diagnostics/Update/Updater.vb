@@ -164,9 +164,9 @@ Public Class Updater
             End If
             Dim DosyaYeri As New FileInfo(Path.Combine(Project.DosyaYolu, Project.DosyaAdi, Project.ExecutableFileName + ".exe"))
             Dim DesktopFolder As String = My.Computer.FileSystem.SpecialDirectories.Desktop
-            Dim FiledekstopPath As String = DesktopFolder + "\" + Project.LinkName + ".lnk"
-            If File.Exists(FiledekstopPath) Then
-                File.Delete(FiledekstopPath)
+            Dim FileDesktopPath As String = DesktopFolder + "\" + Project.LinkName + ".lnk"
+            If File.Exists(FileDesktopPath) Then
+                File.Delete(FileDesktopPath)
             End If
             Dim ExeDosyaYeri = DosyaYeri.DirectoryName
             Dim WshShell, oShellLink As Object
